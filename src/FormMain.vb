@@ -50,7 +50,6 @@ Public Class FormMain
 
   '=======通信関連=========================
   Private WithEvents waveIn As WaveInEvent
-  Private WithEvents waveOut As WaveOutEvent
   Private bw As BufferedWaveProvider
 
   'LowPassLPFのプロセッサー生成時変数
@@ -348,6 +347,10 @@ Public Class FormMain
           StrOptionToneFreequencyMain = Convert.ToDecimal(strSetting(outcount))
         Case OPTION_TONE_SETMAIN_GAIN
           StrOptionToneGainMain = strSetting(outcount)
+          ' Main is the set on show until TONE_SET_MEMORY is applied, and unchecking it stores the
+          ' controls into Main, so they must show Main's loaded values by then.
+          NumericUpDownKeyFrequency.Value = StrOptionToneFreequencyMain
+          TrackBarToneGain.Value = StrOptionToneGainMain
         Case OPTION_TONE_SET1_NAME
           StrOptionToneSet1Name = strSetting(outcount)
           TextBoxToneSet1.Text = StrOptionToneSet1Name

@@ -1,0 +1,3 @@
+Public Class DialogFileSaved
+
+End Class
