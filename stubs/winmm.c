@@ -69,6 +69,7 @@ typedef struct {
   uint32_t flags;
   void *callback;
   void *instance;
+  void *domain;             /* the application domain that opened the device */
   uint32_t volume;
   FILE *file;               /* output: the WAV being written; input: the WAV being read */
   uint32_t data_bytes;      /* output: bytes written so far; input: bytes left to read */
@@ -76,6 +77,8 @@ typedef struct {
   uint32_t head_bytes;      /* bytes of the head buffer already played or recorded */
   int running;              /* output: not paused; input: started */
   int closing;
+  int alive;                /* while the device's thread runs */
+  pthread_cond_t ended;
   double owed;              /* bytes of play or record time not yet spent */
   pthread_mutex_t lock;
   pthread_t thread;
@@ -86,10 +89,11 @@ typedef struct {
 /* ---- Mono's embedding API, for events and window messages ---- */
 
 static struct {
-  void *(*get_root_domain)(void);
-  void *(*thread_attach)(void *);
+  void *(*domain_get)(void);
+  void (*thread_create)(void *, void *(*)(void *), void *);
   void *(*thread_current)(void);
-  void (*thread_detach)(void *);
+  void *(*enter_gc_safe_region)(void **);
+  void (*exit_gc_safe_region)(void *, void **);
   void *(*get_corlib)(void);
   void *(*image_loaded)(const char *);
   void *(*class_from_name)(void *, const char *, const char *);
@@ -99,10 +103,11 @@ static struct {
 static pthread_once_t mono_once = PTHREAD_ONCE_INIT;
 
 static void mono_load(void) {
-  mono.get_root_domain = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
-  mono.thread_attach = dlsym(RTLD_DEFAULT, "mono_thread_attach");
+  mono.domain_get = dlsym(RTLD_DEFAULT, "mono_domain_get");
+  mono.thread_create = dlsym(RTLD_DEFAULT, "mono_thread_create");
   mono.thread_current = dlsym(RTLD_DEFAULT, "mono_thread_current");
-  mono.thread_detach = dlsym(RTLD_DEFAULT, "mono_thread_detach");
+  mono.enter_gc_safe_region = dlsym(RTLD_DEFAULT, "mono_threads_enter_gc_safe_region");
+  mono.exit_gc_safe_region = dlsym(RTLD_DEFAULT, "mono_threads_exit_gc_safe_region");
   mono.get_corlib = dlsym(RTLD_DEFAULT, "mono_get_corlib");
   mono.image_loaded = dlsym(RTLD_DEFAULT, "mono_image_loaded");
   mono.class_from_name = dlsym(RTLD_DEFAULT, "mono_class_from_name");
@@ -110,16 +115,17 @@ static void mono_load(void) {
   mono.runtime_invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
 }
 
-/* Calls a static method; assembly NULL means mscorlib. */
-static void mono_call(const char *assembly, const char *name_space, const char *class_name,
+static void *mono_method(void *image, const char *name_space, const char *class_name, const char *name, int argc) {
+  void *klass = image ? mono.class_from_name(image, name_space, class_name) : NULL;
+  return klass ? mono.class_get_method_from_name(klass, name, argc) : NULL;
+}
+
+/* Calls a static method in the calling thread's application domain; assembly NULL means mscorlib. */
+static void mono_call(Device *d, const char *assembly, const char *name_space, const char *class_name,
                       const char *method_name, int argc, void **args) {
-  void *image, *klass, *method, *exception = NULL;
-  pthread_once(&mono_once, mono_load);
-  if (!mono.runtime_invoke) return;
-  mono.thread_attach(mono.get_root_domain());
-  image = assembly ? mono.image_loaded(assembly) : mono.get_corlib();
-  klass = image ? mono.class_from_name(image, name_space, class_name) : NULL;
-  method = klass ? mono.class_get_method_from_name(klass, method_name, argc) : NULL;
+  void *method, *exception = NULL;
+  if (!d->domain) return;
+  method = mono_method(assembly ? mono.image_loaded(assembly) : mono.get_corlib(), name_space, class_name, method_name, argc);
   if (method) mono.runtime_invoke(method, NULL, args, &exception);
 }
 
@@ -135,12 +141,12 @@ static void finish(Device *d, WAVEHDR *h) {
     break;
   case CALLBACK_EVENT: {
     void *args[] = { &d->callback };
-    mono_call(NULL, "System.Threading", "NativeEventCalls", "SetEvent_internal", 1, args);
+    mono_call(d, NULL, "System.Threading", "NativeEventCalls", "SetEvent_internal", 1, args);
     break;
   }
   case CALLBACK_WINDOW: {
     void *args[] = { &d->callback, &message, &handle, &h };
-    mono_call("System.Windows.Forms", "System.Windows.Forms", "XplatUI", "PostMessage", 4, args);
+    mono_call(d, "System.Windows.Forms", "System.Windows.Forms", "XplatUI", "PostMessage", 4, args);
     break;
   }
   }
@@ -233,12 +239,34 @@ static double now_seconds(void) {
   return t.tv_sec + t.tv_nsec / 1e9;
 }
 
-/* The device's clock: each pass spends the time since the last on the head of the queue. */
+/* Runs when the device's thread ends, also when the runtime ends it at the program's end. */
+static void thread_ended(void *arg) {
+  Device *d = arg;
+  pthread_mutex_lock(&d->lock);
+  d->alive = 0;
+  pthread_cond_signal(&d->ended);
+  pthread_mutex_unlock(&d->lock);
+}
+
+/* The device's clock: each pass spends the time since the last on the head of the queue.
+   Under Mono it runs on a background thread of the domain that opened the device, so that it can
+   set events and post messages there. Between those calls it stays in a GC-safe region, so that
+   the garbage collector never waits for it, and once a pass it calls Thread.Yield, where the
+   runtime can abort it, as it does to background threads at the program's end. */
 static void *run(void *arg) {
   Device *d = arg;
   double last = now_seconds(), now;
   uint32_t align = FORMAT(d)->nBlockAlign ? FORMAT(d)->nBlockAlign : 1, n, k;
   WAVEHDR *h;
+  uint8_t background = 1;
+  void *background_args[] = { &background }, *exception = NULL, *method, *yield = NULL, *cookie = NULL, *stackdata;
+  if (d->domain) {
+    method = mono_method(mono.get_corlib(), "System.Threading", "Thread", "set_IsBackground", 1);
+    if (method) mono.runtime_invoke(method, mono.thread_current(), background_args, &exception);
+    yield = mono_method(mono.get_corlib(), "System.Threading", "Thread", "Yield", 0);
+    cookie = mono.enter_gc_safe_region(&stackdata);
+  }
+  pthread_cleanup_push(thread_ended, d);
   pthread_mutex_lock(&d->lock);
   while (!d->closing) {
     now = now_seconds();
@@ -266,10 +294,14 @@ static void *run(void *arg) {
     last = now;
     pthread_mutex_unlock(&d->lock);
     usleep(5000);
+    exception = NULL;
+    if (yield) mono.runtime_invoke(yield, NULL, NULL, &exception);
     pthread_mutex_lock(&d->lock);
+    if (exception) break;
   }
   pthread_mutex_unlock(&d->lock);
-  if (mono.thread_current && mono.thread_detach) mono.thread_detach(mono.thread_current());
+  pthread_cleanup_pop(1);
+  if (yield) mono.exit_gc_safe_region(cookie, &stackdata);
   return NULL;
 }
 
@@ -290,6 +322,8 @@ static uint32_t open_device(void **handle, intptr_t id, const WAVEFORMATEX *form
   d->callback = callback;
   d->instance = instance;
   d->flags = flags;
+  pthread_once(&mono_once, mono_load);
+  if (mono.runtime_invoke) d->domain = mono.domain_get();
   d->volume = 0xFFFFFFFF;
   d->running = !input;
   snprintf(path, sizeof(path), "%s/wave%s%d.wav", dir && *dir ? dir : ".", input ? "in" : "out", (int)id + 1);
@@ -304,7 +338,10 @@ static uint32_t open_device(void **handle, intptr_t id, const WAVEFORMATEX *form
     if (d->file) write_wav_header(d);
   }
   pthread_mutex_init(&d->lock, NULL);
-  pthread_create(&d->thread, NULL, run, d);
+  pthread_cond_init(&d->ended, NULL);
+  d->alive = 1;
+  if (d->domain) mono.thread_create(d->domain, run, d);
+  else if (pthread_create(&d->thread, NULL, run, d) == 0) pthread_detach(d->thread);
   *handle = d;
   return MMSYSERR_NOERROR;
 }
@@ -313,10 +350,11 @@ static uint32_t close_device(Device *d) {
   if (!d) return MMSYSERR_INVALHANDLE;
   pthread_mutex_lock(&d->lock);
   d->closing = 1;
+  while (d->alive) pthread_cond_wait(&d->ended, &d->lock);
   pthread_mutex_unlock(&d->lock);
-  pthread_join(d->thread, NULL);
   if (d->file) fclose(d->file);
   pthread_mutex_destroy(&d->lock);
+  pthread_cond_destroy(&d->ended);
   free(d);
   return MMSYSERR_NOERROR;
 }

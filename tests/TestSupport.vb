@@ -55,8 +55,8 @@ Public Module TestSupport
     Raise(form.ButtonKey, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
   End Sub
 
-  Public Function PrivateField(form As Ton2Oscillator11000.FormMain, name As String) As Object
-    Return GetType(Ton2Oscillator11000.FormMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form)
+  Public Function PrivateField(form As Ton2Oscillator11000.FormMain, name As String) As FieldInfo
+    Return GetType(Ton2Oscillator11000.FormMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance)
   End Function
 
   ''' <summary>
