@@ -7,7 +7,7 @@ case "$1" in
 start)
   [ -e /dev/ttyUSB0 ] && [ -e /dev/ttyUSB1 ] && exit 0
   rm -f /dev/ttyUSB0 /dev/ttyUSB1
-  socat pty,raw,echo=0,link=/dev/ttyUSB0 pty,raw,echo=0,link=/dev/ttyUSB1 &
+  socat pty,raw,echo=0,link=/dev/ttyUSB0 pty,raw,echo=0,link=/dev/ttyUSB1 >/dev/null 2>&1 &
   echo $! > $pidfile
   for i in 1 2 3 4 5 6 7 8 9 10; do
     [ -e /dev/ttyUSB0 ] && [ -e /dev/ttyUSB1 ] && exit 0

@@ -67,16 +67,18 @@ Public Class SerialTests
     Pump(300)
     Assert.Equal({FormMain.DITDAHCHAT_URL, FormMain.DITDAHCHAT_URL}, IO.File.ReadAllLines(browserLog))
 
+    ' CTS mode is keyed with the mouse, DSR mode with the keyboard.
     form.ComboBoxKeyComPort2.SelectedItem = "/dev/ttyUSB1"
     For Each mode In {form.RadioButtonComCts, form.RadioButtonComDsr}
+      Dim dsr = mode Is form.RadioButtonComDsr
       mode.Checked = True
       form.RadioButtonKeyOn.Checked = True
       Assert.True(form.SerialPortKey2.IsOpen)
       Assert.False(form.ComboBoxKeyComPort2.Enabled)
-      PressKey(form)
-      Assert.Equal(If(mode Is form.RadioButtonComCts, "RTS", "DTR"), Lines("/dev/ttyUSB1").Trim())
+      PressKey(form, dsr)
+      Assert.Equal(If(dsr, "DTR", "RTS"), Lines("/dev/ttyUSB1").Trim())
       Pump(500)
-      ReleaseKey(form)
+      ReleaseKey(form, dsr)
       Assert.Equal("", Lines("/dev/ttyUSB1").Trim())
       Pump(300)
       form.RadioButtonKeyOff.Checked = True

@@ -53,8 +53,18 @@ Public Class SettingsTests
   End Sub
 
   <Fact>
+  Public Sub ClosingTheWindowSavesTheSettingsAndEndsTheProgram()
+    Dim form = OpenMainForm()
+    form.Close()
+    Assert.True(PumpUntil(Function() form.IsDisposed))
+    Global.Ton2Oscillator11000.My.MyProject.Forms.DialogFileSaved.Dispose()
+    Assert.Equal(35, IO.File.ReadAllLines(SettingsFile).Length)
+  End Sub
+
+  <Fact>
   Public Sub SwitchingSetsStoresTheSetLeftAndLoadsTheSetChosen()
     Dim form = OpenMainForm()
+    Assert.Equal("", IO.File.ReadAllText(SettingsFile))
     form.RadioButtonToneSet1.Checked = True
     Assert.Equal(600D, form.NumericUpDownKeyFrequency.Value)
     Assert.Equal(5, form.TrackBarToneGain.Value)

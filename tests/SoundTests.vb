@@ -113,7 +113,7 @@ Public Class SoundTests
   End Sub
 
   <Fact>
-  Public Sub PlayPlaysTheLastRecordingToTheEndAndStopEndsItEarly()
+  Public Sub PlayPlaysTheLastRecordingOrTheFilePickedOnTheOutputOrMonitorAndStopEndsItEarly()
     Dim form = OpenMainForm()
     WriteInput(3)
     Dim recorded = Measure(Record(form, 1000))
@@ -134,7 +134,32 @@ Public Class SoundTests
     Assert.False(form.ButtonSoundStop.Enabled)
     Pump(200)
     Assert.InRange(Measure(AudioFile("waveout1.wav")).Seconds, 0.1, 0.5)
+
+    Dim picked = IO.Path.Combine(AudioFolder, "picked.wav")
+    Using writer As New WaveFileWriter(picked, New WaveFormat(8000, 16, 1))
+      writer.WriteSamples(Enumerable.Range(0, 4000).Select(Function(i) CShort(10000 * Math.Sin(2 * Math.PI * 800 * i / 8000))).ToArray(), 0, 4000)
+    End Using
+    CloseModal(Sub() form.ButtonOpenRecordedList.PerformClick(), Sub(dialog) PickFile(dialog, picked))
+    form.ButtonSoundPlay.PerformClick()
+    Assert.True(PumpUntil(Function() form.ButtonSoundPlay.ForeColor = SystemColors.ControlText))
+    Assert.InRange(Measure(AudioFile("waveout1.wav"), 0, 0.5).Frequency, 790, 810)
+
+    form.CheckBoxCrossSoundDevice.Checked = True
+    form.ComboBoxOutputDeviceJumper.SelectedIndex = 1
+    form.ButtonSoundPlay.PerformClick()
+    Assert.True(PumpUntil(Function() form.ButtonSoundPlay.ForeColor = SystemColors.ControlText))
+    Assert.InRange(Measure(AudioFile("waveout2.wav"), 0, 0.5).Frequency, 790, 810)
     form.Dispose()
+  End Sub
+
+  ''' <summary>Types a file name into Mono's open-file dialog and opens it.</summary>
+  Private Sub PickFile(dialog As Control, path As String)
+    For Each child As Control In dialog.Controls
+      If TypeOf child Is ComboBox AndAlso DirectCast(child, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then child.Text = path
+    Next
+    For Each child As Control In dialog.Controls
+      If TypeOf child Is Button AndAlso child.Text.Replace("&", "") = "Open" Then DirectCast(child, Button).PerformClick()
+    Next
   End Sub
 
   <Fact>

@@ -47,12 +47,21 @@ Public Module TestSupport
     control.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {args})
   End Sub
 
-  Public Sub PressKey(form As Ton2Oscillator11000.FormMain)
-    Raise(form.ButtonKey, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+  ''' <summary>Presses the Key button with the mouse, or with the space bar while it has the focus.</summary>
+  Public Sub PressKey(form As Ton2Oscillator11000.FormMain, Optional keyboard As Boolean = False)
+    If keyboard Then
+      Raise(form.ButtonKey, "OnKeyDown", New KeyEventArgs(Keys.Space))
+    Else
+      Raise(form.ButtonKey, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+    End If
   End Sub
 
-  Public Sub ReleaseKey(form As Ton2Oscillator11000.FormMain)
-    Raise(form.ButtonKey, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+  Public Sub ReleaseKey(form As Ton2Oscillator11000.FormMain, Optional keyboard As Boolean = False)
+    If keyboard Then
+      Raise(form.ButtonKey, "OnKeyUp", New KeyEventArgs(Keys.Space))
+    Else
+      Raise(form.ButtonKey, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+    End If
   End Sub
 
   Public Function PrivateField(form As Ton2Oscillator11000.FormMain, name As String) As FieldInfo
