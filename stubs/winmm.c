@@ -81,7 +81,6 @@ typedef struct {
   pthread_cond_t ended;
   double owed;              /* bytes of play or record time not yet spent */
   pthread_mutex_t lock;
-  pthread_t thread;
 } Device;
 
 #define FORMAT(d) ((WAVEFORMATEX *)(d)->format)
@@ -312,6 +311,7 @@ static uint32_t open_device(void **handle, intptr_t id, const WAVEFORMATEX *form
   const char *dir = getenv("TON2_AUDIO_DIR");
   char path[4096];
   Device *d;
+  pthread_t thread;
   if (id == -1) id = 0;
   if (id < 0 || id >= (input ? INPUT_DEVICES : OUTPUT_DEVICES)) return MMSYSERR_BADDEVICEID;
   d = calloc(1, sizeof(Device));
@@ -341,7 +341,7 @@ static uint32_t open_device(void **handle, intptr_t id, const WAVEFORMATEX *form
   pthread_cond_init(&d->ended, NULL);
   d->alive = 1;
   if (d->domain) mono.thread_create(d->domain, run, d);
-  else if (pthread_create(&d->thread, NULL, run, d) == 0) pthread_detach(d->thread);
+  else if (pthread_create(&thread, NULL, run, d) == 0) pthread_detach(thread);
   *handle = d;
   return MMSYSERR_NOERROR;
 }

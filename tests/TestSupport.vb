@@ -104,7 +104,7 @@ Public Module TestSupport
       Dim samples(CInt(reader.Length / 4) - 1) As Single
       Dim count = reader.Read(samples, 0, samples.Length)
       Dim first = CInt(fromSecond * format.SampleRate) * format.Channels
-      Dim last = Math.Min(count, CInt(Math.Min(toSecond * format.SampleRate * format.Channels, Integer.MaxValue)))
+      Dim last = Math.Min(count, CInt(toSecond * format.SampleRate) * format.Channels)
       Dim peak As Single = 0
       Dim crossings = 0
       For i = first To last - 1 Step format.Channels
