@@ -700,6 +700,7 @@ Public Class FormMain
               SerialPortKey.Open()
               ' The port list stays locked while the port is open; Key Off unlocks it.
               ComboBoxKeyComPort.Enabled = False
+              TimerKeyingComPort.Start()
             Catch
             End Try
           End If
@@ -828,6 +829,8 @@ Public Class FormMain
 
     If flTriggerOff = True And RadioButtonKeyOff.Checked = True And ButtonKey.Enabled = True Then
 
+      ' Serial keying stops first, so no tick reads a closed port or reaches a disposed player.
+      TimerKeyingComPort.Stop()
       If SerialPortKey.IsOpen = True Then
         Try
           SerialPortKey.Close()
@@ -1123,8 +1126,8 @@ Public Class FormMain
 
 
   ''' <summary>
-  ''' Polling form of SerialPortKey_PinChanged at a 3 ms interval. It uses Stop rather than Pause
-  ''' when the line drops.
+  ''' Polling form of SerialPortKey_PinChanged at a 3 ms interval, run from the serial Key On to Key
+  ''' Off. It uses Stop rather than Pause when the line drops.
   ''' </summary>
   Private Sub TimerKeyingComPort_Tick(sender As Object, e As EventArgs) Handles TimerKeyingComPort.Tick
 

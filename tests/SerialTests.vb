@@ -7,13 +7,18 @@ Imports Ton2Oscillator11000
 ''' </summary>
 Public Class SerialTests
 
-  ''' <summary>The raised lines of a stand-in port, from its lines file (stubs/serial.c).</summary>
-  Private Function Lines(port As String) As String
+  ''' <summary>The lines file of a stand-in port (stubs/serial.c).</summary>
+  Private Function LinesFile(port As String) As String
     Dim readlink = Process.Start(New ProcessStartInfo("readlink", "-f " & port) With {.RedirectStandardOutput = True, .UseShellExecute = False})
     Dim terminal = readlink.StandardOutput.ReadToEnd().Trim()
     readlink.WaitForExit()
-    Dim file = IO.Path.Combine(AudioFolder, terminal.Substring(5).Replace("/", "-"))
-    Return If(IO.File.Exists(file), IO.File.ReadAllText(file), "")
+    Return IO.Path.Combine(AudioFolder, terminal.Substring(5).Replace("/", "-"))
+  End Function
+
+  ''' <summary>The raised lines of a stand-in port.</summary>
+  Private Function Lines(port As String) As String
+    Dim file = LinesFile(port)
+    Return If(IO.File.Exists(file), IO.File.ReadAllText(file).Trim(), "")
   End Function
 
   Private Function OpenWithSerialLines() As FormMain
@@ -52,6 +57,35 @@ Public Class SerialTests
   End Sub
 
   <Fact>
+  Public Sub KeyPortLineKeysTheToneAndTheSecondPortFollowsIt()
+    Dim form = OpenWithSerialLines()
+    form.NumericUpDownKeyFrequency.Value = 800
+    form.RadioButtonKeyingSerial.Checked = True
+    form.ComboBoxKeyComPort.SelectedItem = "/dev/ttyUSB0"
+    form.CheckBoxKeyComPort2.Checked = True
+    form.ComboBoxKeyComPort2.SelectedItem = "/dev/ttyUSB1"
+    For Each mode In {form.RadioButtonComCts, form.RadioButtonComDsr}
+      Dim dsr = mode Is form.RadioButtonComDsr
+      mode.Checked = True
+      form.RadioButtonKeyOn.Checked = True
+      Pump(300)
+      IO.File.WriteAllText(LinesFile("/dev/ttyUSB0"), If(dsr, "DSR", "CTS"))
+      Assert.True(PumpUntil(Function() Lines("/dev/ttyUSB1") = If(dsr, "DTR", "RTS")))
+      Assert.Equal(Color.Blue, form.ButtonKey.BackColor)
+      Pump(700)
+      IO.File.WriteAllText(LinesFile("/dev/ttyUSB0"), "")
+      Assert.True(PumpUntil(Function() Lines("/dev/ttyUSB1") = ""))
+      Pump(300)
+      form.RadioButtonKeyOff.Checked = True
+      Pump(100)
+      Dim tone = Measure(AudioFile("waveout1.wav"), 0.1, 0.6)
+      Assert.InRange(tone.Seconds, 0.6, 0.9)
+      Assert.InRange(tone.Frequency, 790, 810)
+    Next
+    form.Dispose()
+  End Sub
+
+  <Fact>
   Public Sub DitDahChatOpensTheSiteOnceAndTheSecondPortFollowsTheKey()
     Dim browserLog = IO.Path.GetTempFileName()
     Environment.SetEnvironmentVariable("TON2_BROWSER_LOG", browserLog)
@@ -76,10 +110,10 @@ Public Class SerialTests
       Assert.True(form.SerialPortKey2.IsOpen)
       Assert.False(form.ComboBoxKeyComPort2.Enabled)
       PressKey(form, dsr)
-      Assert.Equal(If(dsr, "DTR", "RTS"), Lines("/dev/ttyUSB1").Trim())
+      Assert.Equal(If(dsr, "DTR", "RTS"), Lines("/dev/ttyUSB1"))
       Pump(500)
       ReleaseKey(form, dsr)
-      Assert.Equal("", Lines("/dev/ttyUSB1").Trim())
+      Assert.Equal("", Lines("/dev/ttyUSB1"))
       Pump(300)
       form.RadioButtonKeyOff.Checked = True
       Assert.False(form.SerialPortKey2.IsOpen)
