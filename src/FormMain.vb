@@ -687,7 +687,7 @@ Public Class FormMain
           ComboBoxKeyComPort.Select()
         ElseIf ComboBoxKeyComPort.Text <> Nothing Then
           ' The port is closed and reopened so that a port name changed since the last Key On
-          ' takes effect. Errors are swallowed and leave the port closed.
+          ' takes effect. A port that fails to open is reported and left closed.
           If SerialPortKey.IsOpen = True Then
             Try
               SerialPortKey.Close()
@@ -701,7 +701,8 @@ Public Class FormMain
               ' The port list stays locked while the port is open; Key Off unlocks it.
               ComboBoxKeyComPort.Enabled = False
               TimerKeyingComPort.Start()
-            Catch
+            Catch ex As Exception
+              MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
             End Try
           End If
         End If
@@ -725,7 +726,8 @@ Public Class FormMain
               SerialPortKey2.PortName = ComboBoxKeyComPort2.SelectedItem.ToString
               SerialPortKey2.Open()
               ComboBoxKeyComPort2.Enabled = False
-            Catch
+            Catch ex As Exception
+              MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
             End Try
           End If
         End If
@@ -1250,10 +1252,18 @@ Public Class FormMain
 
   ''' <summary>
   ''' Serial keying: a level change on CTS or DSR of the key port starts or pauses the tone.
-  ''' SerialPort raises PinChanged on a worker thread, not the UI thread.
+  ''' SerialPort raises PinChanged on a worker thread, so the event is handed to the UI thread,
+  ''' where it does nothing once Key Off has closed the port and disposed the players.
   ''' </summary>
   Private Sub SerialPortKey_PinChanged(sender As Object,
     e As IO.Ports.SerialPinChangedEventArgs) Handles SerialPortKey.PinChanged
+
+    If InvokeRequired Then
+      BeginInvoke(New SerialPinChangedEventHandler(AddressOf SerialPortKey_PinChanged), sender, e)
+      Exit Sub
+    ElseIf SerialPortKey.IsOpen = False Then
+      Exit Sub
+    End If
 
     If RadioButtonComCts.Checked Then
       ' The mirrored branches are tested first, so the plain branches below run only when the
@@ -1431,9 +1441,10 @@ Public Class FormMain
         flwaveIn.StartRecording()
       ElseIf CheckBoxSoundLoopback.Checked = True Then
         '周辺ノイズキャッチ用マイクの初期設定
-        cpwaveIn = New WasapiLoopbackCapture() With {
-          .ShareMode = ComboBoxOutputDeviceJumper.SelectedIndex
-        }
+        ' The monitor device is found by name, since WASAPI does not number devices as waveOut
+        ' does. waveOut cuts names to 31 characters.
+        cpwaveIn = New WasapiLoopbackCapture(New MMDeviceEnumerator().EnumerateAudioEndPoints(DataFlow.Render, DeviceState.Active).First(
+          Function(device) device.FriendlyName.StartsWith(ComboBoxOutputDeviceJumper.Text)))
 
         ' In stereo, 44100 Hz 16-bit is 176400 bytes per second, about 10.6 MB per minute, all
         ' held in memory until Stop.
@@ -1539,12 +1550,12 @@ Public Class FormMain
         'ファイルパス＋ファイル名の設定
         StrRecordedDateTimeFileNamePath = (Application.StartupPath & "\RecData\" & fileName)
 
-        ' An IOException is retried once after closing the playback reader, which may still hold a
-        ' file open. A second failure is not caught here.
+        ' An IOException is retried once after closing the playback reader, if any, which may
+        ' still hold a file open. A second failure is not caught here.
         Try
           File.WriteAllBytes(StrRecordedDateTimeFileNamePath, flrecordingData.ToArray())
         Catch ex As System.IO.IOException
-          flreader.Close()
+          flreader?.Close()
           File.WriteAllBytes(StrRecordedDateTimeFileNamePath, flrecordingData.ToArray())
         End Try
       ElseIf CheckBoxSoundLoopback.Checked = True Then
@@ -1559,11 +1570,12 @@ Public Class FormMain
         Try
           File.WriteAllBytes(StrRecordedDateTimeFileNamePath, cprecordingData.ToArray())
         Catch ex As System.IO.IOException
-          flreader.Close()
+          flreader?.Close()
           File.WriteAllBytes(StrRecordedDateTimeFileNamePath, cprecordingData.ToArray())
         End Try
       End If
       'Waveファイル書込み監視タイマーイベントの起動
+      waveWatcher?.Dispose()
       waveWatcher = New FileSystemWatcher
 
       ' The watcher only looks at last-write changes to the new file. SynchronizingObject raises

@@ -175,6 +175,11 @@ Public Class SoundTests
     Assert.NotNull(message)
     Assert.Equal(SystemColors.ControlText, form.ButtonSoundPlay.ForeColor)
     Assert.True(form.ButtonSoundRecord.Enabled)
+
+    ' A recording that cannot be saved, before anything has played, fails with the save's own error.
+    WriteInput(1)
+    IO.Directory.Delete(RecDataFolder, True)
+    Assert.Throws(Of IO.DirectoryNotFoundException)(Sub() Record(form, 300))
     form.Dispose()
   End Sub
 
