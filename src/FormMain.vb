@@ -275,7 +275,7 @@ Public Class FormMain
       Exit Sub
     End Try
     'ファイルの全てを1行(配列の1要素)ずつ読み込む
-    ReDim strSetting(35)
+    ReDim strSetting(OPTIONS_MAX)
     outcount = 1
 
     For Each work As String In strLines
