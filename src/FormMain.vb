@@ -1635,7 +1635,7 @@ Public Class FormMain
 
     ' A frequency of 0 means the set was never saved, since the NumericUpDown cannot go below 100.
     ' The set then gets 600 Hz and gain 5, and those defaults are stored at once.
-    If Convert.ToDouble(StrOptionToneFreequencyMain) = "0" Then
+    If StrOptionToneFreequencyMain = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencyMain = NumericUpDownKeyFrequency.Value
@@ -1645,7 +1645,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencyMain
       TrackBarToneGain.Value = StrOptionToneGainMain
     ElseIf RadioButtonToneSetMain.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencyMain) = "0" Then
+      If StrOptionToneFreequencyMain = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainMain = "0" Then
@@ -1667,7 +1667,7 @@ Public Class FormMain
   Private Sub RadioButtonToneSet1_CheckedChanged(sender As Object, e As EventArgs) _
       Handles RadioButtonToneSet1.CheckedChanged
 
-    If Convert.ToDouble(StrOptionToneFreequencySet1) = "0" Then
+    If StrOptionToneFreequencySet1 = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencySet1 = NumericUpDownKeyFrequency.Value
@@ -1678,7 +1678,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet1
       TrackBarToneGain.Value = StrOptionToneGainSet1
     ElseIf RadioButtonToneSet1.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencySet1) = "0" Then
+      If StrOptionToneFreequencySet1 = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainSet1 = "0" Then
@@ -1700,7 +1700,7 @@ Public Class FormMain
   Private Sub RadioButtonToneSet2_CheckedChanged(sender As Object, e As EventArgs) _
       Handles RadioButtonToneSet2.CheckedChanged
 
-    If Convert.ToDouble(StrOptionToneFreequencySet2) = "0" Then
+    If StrOptionToneFreequencySet2 = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencySet2 = NumericUpDownKeyFrequency.Value
@@ -1711,7 +1711,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet2
       TrackBarToneGain.Value = StrOptionToneGainSet2
     ElseIf RadioButtonToneSet2.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencySet2) = "0" Then
+      If StrOptionToneFreequencySet2 = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainSet2 = "0" Then
@@ -1733,7 +1733,7 @@ Public Class FormMain
   Private Sub RadioButtonToneSet3_CheckedChanged(sender As Object, e As EventArgs) _
       Handles RadioButtonToneSet3.CheckedChanged
 
-    If Convert.ToDouble(StrOptionToneFreequencySet3) = "0" Then
+    If StrOptionToneFreequencySet3 = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencySet3 = NumericUpDownKeyFrequency.Value
@@ -1744,7 +1744,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet3
       TrackBarToneGain.Value = StrOptionToneGainSet3
     ElseIf RadioButtonToneSet3.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencySet3) = "0" Then
+      If StrOptionToneFreequencySet3 = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainSet3 = "0" Then
@@ -1826,7 +1826,7 @@ Public Class FormMain
   Private Sub RadioButtonToneSet4_CheckedChanged(sender As Object, e As EventArgs) _
       Handles RadioButtonToneSet4.CheckedChanged
 
-    If Convert.ToDouble(StrOptionToneFreequencySet4) = "0" Then
+    If StrOptionToneFreequencySet4 = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencySet4 = NumericUpDownKeyFrequency.Value
@@ -1837,7 +1837,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet4
       TrackBarToneGain.Value = StrOptionToneGainSet4
     ElseIf RadioButtonToneSet4.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencySet4) = "0" Then
+      If StrOptionToneFreequencySet4 = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainSet4 = "0" Then
@@ -1859,7 +1859,7 @@ Public Class FormMain
   Private Sub RadioButtonToneSet5_CheckedChanged(sender As Object, e As EventArgs) _
       Handles RadioButtonToneSet5.CheckedChanged
 
-    If Convert.ToDouble(StrOptionToneFreequencySet5) = "0" Then
+    If StrOptionToneFreequencySet5 = 0 Then
       NumericUpDownKeyFrequency.Value = 600
       TrackBarToneGain.Value = 5
       StrOptionToneFreequencySet5 = NumericUpDownKeyFrequency.Value
@@ -1870,7 +1870,7 @@ Public Class FormMain
       NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet5
       TrackBarToneGain.Value = StrOptionToneGainSet5
     ElseIf RadioButtonToneSet5.Checked = False Then
-      If Convert.ToDouble(StrOptionToneFreequencySet5) = "0" Then
+      If StrOptionToneFreequencySet5 = 0 Then
         NumericUpDownKeyFrequency.Value = 600
       End If
       If StrOptionToneGainSet5 = "0" Then
