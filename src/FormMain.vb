@@ -766,8 +766,6 @@ Public Class FormMain
       sg.Gain = TrackBarToneGain.Value * 0.1
       sg.Frequency = Convert.ToDouble(NumericUpDownKeyFrequency.Value)
 
-      waveOutTone = New WaveOut
-
       ' Each output has its own SignalGenerator. A player pulls samples from its provider, so
       ' sharing one generator would split the samples between the two devices.
       If CheckBoxCrossSoundDevice.Checked = True Then
@@ -794,8 +792,6 @@ Public Class FormMain
 
         sgMonitor.Gain = TrackBarToneGain.Value * 0.1
         sgMonitor.Frequency = Convert.ToDouble(NumericUpDownKeyFrequency.Value)
-
-        waveOutToneMonitor = New WaveOut
 
         ' DeviceNumber takes the combo index, which equals the device number because FormMain_Load
         ' adds devices in order from 0 to DeviceCount - 1.
@@ -1476,8 +1472,6 @@ Public Class FormMain
   ''' </summary>
   Private Sub ButtonSoundPlay_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonSoundPlay.Click
 
-    Dim ex As Exception
-
     '再生中でなく、録音中であるかのチェック
     If ButtonSoundPlay.ForeColor <> SystemColors.ControlText Then
       Exit Sub
@@ -1488,7 +1482,6 @@ Public Class FormMain
 
     Try
       flreader = New AudioFileReader(StrRecordedDateTimeFileNamePath)
-      flwaveOutPlay = New WaveOut
       ' With the monitor enabled, playback goes to the monitor device instead of the main output.
       If CheckBoxCrossSoundDevice.Checked = False Then
         '自分で聞くMonitor再生パスの設定（マイコンからヘッドフォーンアウト）
@@ -1514,7 +1507,7 @@ Public Class FormMain
       ButtonSoundStop.Enabled = True
       ButtonOpenRecordedList.Enabled = False
 
-    Catch ex
+    Catch ex As Exception
       MsgBox(ex.Message)
     End Try
 
@@ -1788,7 +1781,6 @@ Public Class FormMain
   Private Sub ButtonOpenRecordedList_Click(sender As Object, e As EventArgs) Handles ButtonOpenRecordedList.Click
 
     Dim OpenWaveFileDialog As New OpenFileDialog()
-    Dim ofd_fileName As String
 
     '初期表示するファイル名
     OpenWaveFileDialog.FileName = StrRecordedDateTimeFileNamePath
@@ -1810,8 +1802,7 @@ Public Class FormMain
 
     '［ファイルを開く］ダイアログを表示する
     If OpenWaveFileDialog.ShowDialog() = DialogResult.OK Then
-      ofd_fileName = OpenWaveFileDialog.FileName
-      StrRecordedDateTimeFileNamePath = ofd_fileName
+      StrRecordedDateTimeFileNamePath = OpenWaveFileDialog.FileName
       ButtonSoundPlay.Enabled = True
     End If
   End Sub
